@@ -4,7 +4,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Reflected snapshot of one type: its name, kind, base chain, interfaces and public members. The
-''' member collections can merge in ancestors' members, depending on ClassCollection._levels.
+''' member collections can merge in ancestors' members, depending on Window1._levels.
 ''' </summary>
 Public Class ClassData 
     Implements INotifyPropertyChanged
@@ -76,7 +76,7 @@ Public Class ClassData
 #Region "Self-shortcuts"
     ''' <summary>
     ''' Returns the ClassData for the t-th ancestor in InheritsFrom. Returns Nothing when t is past
-    ''' the end of the chain or that ancestor was never loaded into ClassCollection.classes.
+    ''' the end of the chain or that ancestor was never loaded into Window1.classes.
     ''' </summary>
     Private Function GetClass(t) As ClassData
         If t >= _inheritsFrom.Count Then
@@ -87,11 +87,11 @@ Public Class ClassData
         baseClass = _inheritsFrom(t)
 
         ' Lookup is by short type name only, because InheritsFrom stores Type.Name.
-        If Not ClassCollection.classes.ContainsKey(baseClass) Then
+        If Not Window1.classes.ContainsKey(baseClass) Then
             Return Nothing
         End If
 
-        Return ClassCollection.classes.Item(baseClass)
+        Return Window1.classes.Item(baseClass)
     End Function
 #End Region
 
@@ -101,14 +101,14 @@ Public Class ClassData
             ' At zero or fewer levels this returns the backing list itself, so the constructor's
             ' Add, Clear and AddRange calls reach _properties. Above zero it returns a fresh list,
             ' and changes to that list are lost.
-            If ClassCollection._levels <= 0 Then Return _properties
+            If Window1._levels <= 0 Then Return _properties
 
             Dim allProperties As New List(Of PropertyData)
             allProperties.AddRange(_properties.ToArray)
 
             ' With _levels = 2 and InheritsFrom {B, A}, the result is own members, then B's, then
             ' A's. Ancestors that are not loaded are skipped.
-            For t = 0 To ClassCollection._levels - 1
+            For t = 0 To Window1._levels - 1
                 Dim c As ClassData
                 c = GetClass(t)
 
@@ -129,12 +129,12 @@ Public Class ClassData
 
     Public ReadOnly Property Methods As List(Of MethodData)
         Get
-            If ClassCollection._levels <= 0 Then Return _methods
+            If Window1._levels <= 0 Then Return _methods
 
             Dim allMethods As New List(Of MethodData)
             allMethods.AddRange(_methods.ToArray)
 
-            For t = 0 To ClassCollection._levels - 1
+            For t = 0 To Window1._levels - 1
                 Dim c As ClassData = GetClass(t)
                 If c Is Nothing Then Continue For
 
@@ -148,12 +148,12 @@ Public Class ClassData
 
     Public ReadOnly Property Events As List(Of EventData)
         Get
-            If ClassCollection._levels <= 0 Then Return _events
+            If Window1._levels <= 0 Then Return _events
 
             Dim allEvents As New List(Of EventData)
             allEvents.AddRange(_events.ToArray)
 
-            For t = 0 To ClassCollection._levels - 1
+            For t = 0 To Window1._levels - 1
                 Dim c As ClassData = GetClass(t)
                 If c Is Nothing Then Continue For
 
@@ -167,12 +167,12 @@ Public Class ClassData
 
     Public ReadOnly Property Fields As List(Of FieldData)
         Get
-            If ClassCollection._levels <= 0 Then Return _fields
+            If Window1._levels <= 0 Then Return _fields
 
             Dim allFields As New List(Of FieldData)
             allFields.AddRange(_fields.ToArray)
 
-            For t = 0 To ClassCollection._levels - 1
+            For t = 0 To Window1._levels - 1
                 Dim c As ClassData = GetClass(t)
                 If c Is Nothing Then Continue For
 
@@ -191,22 +191,22 @@ Public Class ClassData
             ' IsChecked is nullable, and an unchecked or indeterminate box omits that kind. The
             ' boxes are read on every get, so a checkbox change needs SendNotice before bindings
             ' update.
-            If ClassCollection._window.ctlDisplayProperties.IsChecked Then
+            If Window1._window.ctlDisplayProperties.IsChecked Then
                 allItems.AddRange((From item In Properties
                                       Select New SingleItem With {.Name = item.Name, .Text = item.Text}).ToArray)
             End If
 
-            If ClassCollection._window.ctlDisplayMethods.IsChecked Then
+            If Window1._window.ctlDisplayMethods.IsChecked Then
                 allItems.AddRange((From item In Methods
                                       Select New SingleItem With {.Name = item.Name, .Text = item.Text}).ToArray)
             End If
 
-            If ClassCollection._window.ctlDisplayEvents.IsChecked Then
+            If Window1._window.ctlDisplayEvents.IsChecked Then
                 allItems.AddRange((From item In Events
                                       Select New SingleItem With {.Name = item.Name, .Text = item.Text}).ToArray)
             End If
 
-            If ClassCollection._window.ctlDisplayFields.IsChecked Then
+            If Window1._window.ctlDisplayFields.IsChecked Then
                 allItems.AddRange((From item In Fields
                                       Select New SingleItem With {.Name = item.Name, .Text = item.Text}).ToArray)
             End If

@@ -107,7 +107,7 @@ Public Class PropertyData
 
             ' The "(from X)" suffix appears only when lists are merged across levels, so rows can
             ' be told apart by source.
-            If ClassCollection._levels > 0 Then
+            If Window1._levels > 0 Then
                 builder.Append(" (from ")
                 builder.Append(_className)
                 builder.Append(")")
@@ -254,7 +254,7 @@ Public Class MethodData
                 builder.Append(_returnType)
             End If
 
-            If ClassCollection._levels > 0 Then
+            If Window1._levels > 0 Then
                 builder.Append(" (from ")
                 builder.Append(_className)
                 builder.Append(")")
@@ -347,7 +347,7 @@ Public Class EventData
 
             builder.Append(")")
 
-            If ClassCollection._levels > 0 Then
+            If Window1._levels > 0 Then
                 builder.Append(" (from ")
                 builder.Append(_className)
                 builder.Append(")")
@@ -459,7 +459,7 @@ Public Class FieldData
                 builder.Append(_typeName)
             End If
 
-            If ClassCollection._levels > 0 Then
+            If Window1._levels > 0 Then
                 builder.Append(" (from ")
                 builder.Append(_className)
                 builder.Append(")")

@@ -83,3 +83,16 @@ Partial Friend NotInheritable Class MySettings
         End Get
     End Property
 End Class
+
+Namespace My
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        Friend ReadOnly Property Settings() As Global.SearchWPF.MySettings
+            Get
+                Return Global.SearchWPF.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
