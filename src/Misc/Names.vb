@@ -101,9 +101,9 @@ Public Class Names
         shorts.Add("northeast", "Ne")
         shorts.Add("southeast", "Se")
         shorts.Add("northwest", "Nw")
-        shorts.Add("southwest", "Ww")
+        shorts.Add("southwest", "Sw")
         shorts.Add("ounce", "Oz")
-        shorts.Add("ounces", "Pz")
+        shorts.Add("ounces", "Oz")
         shorts.Add("population", "Pop")
         shorts.Add("revised", "Rev")
         shorts.Add("square", "Sq")
@@ -253,7 +253,9 @@ Public Class Names
         Next
 
         'fix double spaces
-        value = Replace(value, "  ", " ")
+        Do While InStr(value, "  ") > 0
+            value = Replace(value, "  ", " ")
+        Loop
 
         'fix short words
         Dim words() As String = Split(value, " ")
