@@ -147,10 +147,10 @@ Public Class Window1
         ctlFilter.Text = String.Empty
     End Sub
     ''' <summary>
-    ''' Despite the name, this handles the namespace, implements and inherits-from boxes, not
-    ''' ctlAccess.
+    ''' Refreshes the list when any of the access, namespace, implements and inherits-from boxes
+    ''' loses focus.
     ''' </summary>
-    Private Sub ctlAccess_LostFocus(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles ctlNamespaces.LostFocus, ctlImplements.LostFocus, ctlInheritsFrom.LostFocus
+    Private Sub ctlAccess_LostFocus(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles ctlAccess.LostFocus, ctlNamespaces.LostFocus, ctlImplements.LostFocus, ctlInheritsFrom.LostFocus
         ctlFilter.updateList(False)
 
     End Sub
