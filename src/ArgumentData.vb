@@ -85,10 +85,11 @@ Public Class ArgumentData
 
         _isOptional = param.IsOptional
 
-        ' Reflection reports a parameter with no default as DBNull.Value, and a default of Nothing
-        ' as Nothing; both are stored as an empty string.
-        If param.DefaultValue IsNot System.DBNull.Value AndAlso param.DefaultValue IsNot Nothing Then
-            _defaultValue = param.DefaultValue.ToString
+        ' RawDefaultValue reads the metadata, so it serves reflection-only parameters too. It reports
+        ' a parameter with no default as DBNull.Value, and a default of Nothing as Nothing; both are
+        ' stored as an empty string.
+        If param.RawDefaultValue IsNot System.DBNull.Value AndAlso param.RawDefaultValue IsNot Nothing Then
+            _defaultValue = param.RawDefaultValue.ToString
         Else
             _defaultValue = String.Empty
         End If

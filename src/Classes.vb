@@ -486,9 +486,10 @@ Public Class FieldData
 
         If _isEnum And _constant Then
             Dim enumType = [Enum].GetUnderlyingType(field.DeclaringType)
-            ' The value is converted to its underlying integer so {0:x} gives minimal lowercase
-            ' hex. For example, 255 becomes "&hff", and -1 stored as Int32 becomes "&hffffffff".
-            _value = "&h" & String.Format("{0:x}", [Convert].ChangeType([Enum].Parse(field.DeclaringType, field.Name), _
+            ' The raw constant is read from the metadata, which a reflection-only type allows, as its
+            ' underlying integer, so {0:x} gives minimal lowercase hex. For example, 255 becomes
+            ' "&hff", and -1 stored as Int32 becomes "&hffffffff".
+            _value = "&h" & String.Format("{0:x}", [Convert].ChangeType(field.GetRawConstantValue(), _
                       enumType, System.Globalization.CultureInfo.InvariantCulture))
         Else
             _isEnum = False

@@ -57,7 +57,12 @@ Public Class Window1
         If Not My.Computer.FileSystem.FileExists(FileString) Then
             MsgBox("Can't find .Net assemblies")
         End If
-        parent = System.Reflection.Assembly.LoadFile(FileString)
+        ' Reference assemblies load only reflection-only, which does not load their own references:
+        ' those are read from the same folder.
+        Dim folder = IO.Path.GetDirectoryName(FileString)
+        AddHandler AppDomain.CurrentDomain.ReflectionOnlyAssemblyResolve,
+            Function(s, args) System.Reflection.Assembly.ReflectionOnlyLoadFrom(IO.Path.Combine(folder, New Reflection.AssemblyName(args.Name).Name & ".dll"))
+        parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
         list.AddRange(GetList(parent, inhertied).ToArray)
 
         FileString = "C:\Program Files\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationFramework.dll"
@@ -67,7 +72,7 @@ Public Class Window1
         If Not My.Computer.FileSystem.FileExists(FileString) Then
             MsgBox("Can't find .Net assemblies")
         End If
-        parent = System.Reflection.Assembly.LoadFile(FileString)
+        parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
         list.AddRange(GetList(parent, inhertied).ToArray)
 
         For Each c In list
