@@ -47,7 +47,9 @@ Public Class Window1
     ''' Dispatcher call at the end.
     ''' </summary>
     Private Sub Building(ByVal inhertied As Boolean)
-        list.Clear()
+        ' The types are gathered in a list of this thread's own, which replaces the window's list
+        ' only when complete, so the UI thread never reads a list that is still being filled.
+        Dim list As New List(Of ClassData)
 
         Dim parent As System.Reflection.Assembly
         Dim FileString As String = "C:\Program Files\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationCore.dll"
@@ -55,15 +57,18 @@ Public Class Window1
             FileString = "C:\Program Files (x86)\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationCore.dll"
         End If
         If Not My.Computer.FileSystem.FileExists(FileString) Then
+            ' A missing assembly is skipped, so the build still ends and the window shows what
+            ' was found.
             MsgBox("Can't find .Net assemblies")
+        Else
+            ' Reference assemblies load only reflection-only, which does not load their own
+            ' references: those are read from the same folder.
+            Dim folder = IO.Path.GetDirectoryName(FileString)
+            AddHandler AppDomain.CurrentDomain.ReflectionOnlyAssemblyResolve,
+                Function(s, args) System.Reflection.Assembly.ReflectionOnlyLoadFrom(IO.Path.Combine(folder, New Reflection.AssemblyName(args.Name).Name & ".dll"))
+            parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
+            list.AddRange(GetList(parent, inhertied).ToArray)
         End If
-        ' Reference assemblies load only reflection-only, which does not load their own references:
-        ' those are read from the same folder.
-        Dim folder = IO.Path.GetDirectoryName(FileString)
-        AddHandler AppDomain.CurrentDomain.ReflectionOnlyAssemblyResolve,
-            Function(s, args) System.Reflection.Assembly.ReflectionOnlyLoadFrom(IO.Path.Combine(folder, New Reflection.AssemblyName(args.Name).Name & ".dll"))
-        parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
-        list.AddRange(GetList(parent, inhertied).ToArray)
 
         FileString = "C:\Program Files\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationFramework.dll"
         If Not My.Computer.FileSystem.FileExists(FileString) Then
@@ -71,9 +76,10 @@ Public Class Window1
         End If
         If Not My.Computer.FileSystem.FileExists(FileString) Then
             MsgBox("Can't find .Net assemblies")
+        Else
+            parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
+            list.AddRange(GetList(parent, inhertied).ToArray)
         End If
-        parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
-        list.AddRange(GetList(parent, inhertied).ToArray)
 
         For Each c In list
             ' The first class seen under a name wins. PresentationCore is read before
@@ -83,6 +89,7 @@ Public Class Window1
                 classes.Add(c.Name, c)
             End If
         Next
+        Me.list = list
         Me.Dispatcher.BeginInvoke(DispatcherPriority.Normal, New Action(AddressOf OnBuildDone))
 
     End Sub
@@ -141,7 +148,14 @@ Public Class Window1
         If ctlNamespaces.Text <> String.Empty Then
             lst = lst.Where(Function(c) UCase(c.NamespaceName) = UCase(ctlNamespaces.Text))
         End If
-        Dim myList = lst.ToArray
+        Dim myList As ClassData()
+        Try
+            myList = lst.ToArray
+        Catch ex As ArgumentException
+            ' Like rejects an unfinished pattern, such as an unmatched "[", which then matches
+            ' nothing.
+            myList = {}
+        End Try
         Return myList
     End Function
     Private Sub ClearCriteria()
@@ -228,7 +242,7 @@ Public Class Window1
         SetLabelColor()
     End Sub
 
-    Private Sub ctlInheritsFrom_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ctlInheritsFrom.MouseDoubleClick
+    Private Sub ctlInheritsFrom_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ctlInheritsList.MouseDoubleClick
         If _navigating Then Return
         _navigating = True
         _timer.Start()
