@@ -98,9 +98,8 @@ Public Class ClassData
 #Region "Public Collections"
     Public ReadOnly Property Properties As List(Of PropertyData)
         Get
-            ' At zero or fewer levels this returns the backing list itself, so the constructor's
-            ' Add, Clear and AddRange calls reach _properties. Above zero it returns a fresh list,
-            ' and changes to that list are lost.
+            ' At zero or fewer levels this returns the backing list itself. Above zero it returns a
+            ' fresh list, and changes to that list are lost, so the constructor fills _properties.
             If Window1._levels <= 0 Then Return _properties
 
             Dim allProperties As New List(Of PropertyData)
@@ -252,7 +251,7 @@ Public Class ClassData
         For Each specialProperty In (From prop In item.GetProperties(BindingFlags.Public Or BindingFlags.Instance Or
                                                                      BindingFlags.DeclaredOnly Or BindingFlags.Static)
                                          Order By prop.Name Select New PropertyData(prop, item.Name)).ToArray
-            Properties.Add(specialProperty)
+            _properties.Add(specialProperty)
         Next
 
         ' Without DeclaredOnly, inherited public instance members appear too. FlattenHierarchy
@@ -263,35 +262,35 @@ Public Class ClassData
             ' Skips accessors such as get_, set_, add_ and remove_, plus operators, so they do not
             ' show up twice as methods.
             If Not member.IsSpecialName Then
-                Methods.Add(New MethodData(member, Name))
+                _methods.Add(New MethodData(member, Name))
             End If
         Next
 
-        ' The query is lazy over Methods itself, so it must be materialized with ToArray before
+        ' The query is lazy over _methods itself, so it must be materialized with ToArray before
         ' Clear empties its source.
-        Dim sortedMethods = (From entry In Methods Order By entry.Name Select entry).ToArray
-        Methods.Clear()
-        Methods.AddRange(sortedMethods)
+        Dim sortedMethods = (From entry In _methods Order By entry.Name Select entry).ToArray
+        _methods.Clear()
+        _methods.AddRange(sortedMethods)
 
         Dim evenes = item.GetEvents(BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or
                                     If(all, BindingFlags.FlattenHierarchy, BindingFlags.DeclaredOnly))
         For Each evene As EventInfo In evenes
-            Events.Add(New EventData(evene, Name))
+            _events.Add(New EventData(evene, Name))
         Next
 
-        Dim sortedEvents = (From entry In Events Order By entry.Name Select entry).ToArray
-        Events.Clear()
-        Events.AddRange(sortedEvents)
+        Dim sortedEvents = (From entry In _events Order By entry.Name Select entry).ToArray
+        _events.Clear()
+        _events.AddRange(sortedEvents)
 
         Dim fieldInfos = item.GetFields(BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or
                                     If(all, BindingFlags.FlattenHierarchy, BindingFlags.DeclaredOnly))
         For Each field As FieldInfo In fieldInfos
-            Fields.Add(New FieldData(field, Name))
+            _fields.Add(New FieldData(field, Name))
         Next
 
-        Dim sortedFields = (From entry In Fields Order By entry.Name Select entry).ToArray
-        Fields.Clear()
-        Fields.AddRange(sortedFields)
+        Dim sortedFields = (From entry In _fields Order By entry.Name Select entry).ToArray
+        _fields.Clear()
+        _fields.AddRange(sortedFields)
     End Sub
 
 #End Region
