@@ -77,7 +77,7 @@ Public Class ArgumentData
         _name = param.Name
         _TypeName = param.ParameterType.Name
 
-        If param.IsOut Then
+        If param.ParameterType.IsByRef Then
             _passBy = "ByRef "
         Else
             _passBy = "ByVal "

@@ -22,7 +22,6 @@ Public Class Names
         shorts.Add("and", "&")
         shorts.Add("dollar", "$")
         shorts.Add("amount", "$")
-        shorts.Add("$ $", "$")
         shorts.Add("times", "x's")
         shorts.Add("one", "1")
         shorts.Add("first", "1st")
@@ -46,22 +45,22 @@ Public Class Names
         shorts.Add("fifteen", "15")
         shorts.Add("sixteen", "16")
         shorts.Add("seventeen", "17")
-        shorts.Add("eightteen", "18")
+        shorts.Add("eighteen", "18")
         shorts.Add("nineteen", "19")
         shorts.Add("twentieth", "20th")
         shorts.Add("twenty", "20")
         shorts.Add("thirtieth", "30th")
         shorts.Add("thirty", "30")
-        shorts.Add("fourtieth", "40th")
-        shorts.Add("fourty", "40")
+        shorts.Add("fortieth", "40th")
+        shorts.Add("forty", "40")
         shorts.Add("fiftieth", "50th")
         shorts.Add("fifty", "50")
         shorts.Add("sixtieth", "60th")
         shorts.Add("sixty", "60")
         shorts.Add("eightieth", "80th")
         shorts.Add("eighty", "80")
-        shorts.Add("nintieth", "90th")
-        shorts.Add("ninty", "90")
+        shorts.Add("ninetieth", "90th")
+        shorts.Add("ninety", "90")
         shorts.Add("january", "Jan")
         shorts.Add("february", "Feb")
         shorts.Add("march", "Mar")
@@ -217,15 +216,16 @@ Public Class Names
         value = Replace(value, "_", " ")
 
         'Add spaces between capital letters
-        For i As Integer = Len(value) - 1 To 2 Step -1
+        For i As Integer = Len(value) To 2 Step -1
 
             'Add a space before a capital letter, unless the letter is part of an acronym
             If Mid(value, i, 1) = UCase(Mid(value, i, 1)) Then
                 ' The loop runs from the end toward the start, so a space inserted before position
                 ' i only shifts characters already visited. Digits, spaces and other caseless
                 ' characters also pass the UCase test. Example: in "UnitPrice", at i = 5 ("P"
-                ' followed by lowercase "r"), the value becomes "Unit Price".
-                If (Mid(value, i + 1, 1) = LCase(Mid(value, i + 1, 1))) AndAlso (Mid(value, i + 1, 1) <> " ") Then
+                ' followed by lowercase "r"), the value becomes "Unit Price". The last character has
+                ' nothing after it, so only the check below can split it off, as in "Point X".
+                If (Mid(value, i + 1, 1) = LCase(Mid(value, i + 1, 1))) AndAlso (Mid(value, i + 1, 1) <> " ") AndAlso (i < Len(value)) Then
                     value = value.Insert(i - 1, " ")
                 End If
             End If
@@ -338,6 +338,7 @@ Public Class Names
         ' Phrases span several words, so they are replaced after the words are joined. They must
         ' be passed in lowercase, because ReplaceWord compares the start, the end and the whole
         ' value in lowercase.
+        value = ReplaceWord(value, "$ $", "$")
         value = ReplaceWord(value, "key business unit", "KBU")
         value = ReplaceWord(value, "key business executive", "KBE")
         value = ReplaceWord(value, "information technology", "IT")
