@@ -35,7 +35,7 @@ Public Class Window1
     End Sub
 
     Private Sub BuildList()
-        ctlWait.visibility = Windows.Visibility.Visible
+        ctlWait.Visibility = Windows.Visibility.Visible
         Dim thr = New System.Threading.Thread(AddressOf Building)
         ' False is passed to every ClassData as its second argument.
         thr.Start(False)
@@ -46,12 +46,12 @@ Public Class Window1
     ''' Runs on a worker thread and must not touch controls. The UI is updated only through the
     ''' Dispatcher call at the end.
     ''' </summary>
-    Private Sub Building(ByVal inhertied As Boolean)
+    Private Sub Building(ByVal inherited As Boolean)
         ' The types are gathered in a list of this thread's own, which replaces the window's list
         ' only when complete, so the UI thread never reads a list that is still being filled.
         Dim list As New List(Of ClassData)
 
-        Dim parent As System.Reflection.Assembly
+        Dim asm As System.Reflection.Assembly
         Dim FileString As String = "C:\Program Files\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationCore.dll"
         If Not My.Computer.FileSystem.FileExists(FileString) Then
             FileString = "C:\Program Files (x86)\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationCore.dll"
@@ -66,8 +66,8 @@ Public Class Window1
             Dim folder = IO.Path.GetDirectoryName(FileString)
             AddHandler AppDomain.CurrentDomain.ReflectionOnlyAssemblyResolve,
                 Function(s, args) System.Reflection.Assembly.ReflectionOnlyLoadFrom(IO.Path.Combine(folder, New Reflection.AssemblyName(args.Name).Name & ".dll"))
-            parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
-            list.AddRange(GetList(parent, inhertied).ToArray)
+            asm = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
+            list.AddRange(GetList(asm, inherited).ToArray)
         End If
 
         FileString = "C:\Program Files\Reference Assemblies\Microsoft\Framework\.NETFramework\v4.5\PresentationFramework.dll"
@@ -77,8 +77,8 @@ Public Class Window1
         If Not My.Computer.FileSystem.FileExists(FileString) Then
             MsgBox("Can't find .Net assemblies")
         Else
-            parent = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
-            list.AddRange(GetList(parent, inhertied).ToArray)
+            asm = System.Reflection.Assembly.ReflectionOnlyLoadFrom(FileString)
+            list.AddRange(GetList(asm, inherited).ToArray)
         End If
 
         For Each c In list
@@ -100,7 +100,7 @@ Public Class Window1
             Me.Dispatcher.BeginInvoke(DispatcherPriority.Normal, New Action(AddressOf OnBuildDone))
             Return
         End If
-        ctlWait.visibility = Windows.Visibility.Collapsed
+        ctlWait.Visibility = Windows.Visibility.Collapsed
         ' The combo lists are filled only on the first build. Later builds keep the existing
         ' choices.
         If ctlAccess.ItemsSource Is Nothing Then
@@ -113,11 +113,8 @@ Public Class Window1
         ctlFilter.Focus()
     End Sub
     Private Function GetList(ByVal asm As Reflection.Assembly, ByVal all As Boolean) As List(Of ClassData)
-        Dim tmp As Type()
-        tmp = asm.GetExportedTypes
-
         Dim list As New List(Of ClassData)
-        For Each t In tmp
+        For Each t In asm.GetExportedTypes
             If t.IsVisible Or Not t.IsNested Or (t.IsNested And t.IsNestedPublic) Then
 
                 list.Add(New ClassData(t, all))
@@ -242,7 +239,7 @@ Public Class Window1
         SetLabelColor()
     End Sub
 
-    Private Sub ctlInheritsFrom_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ctlInheritsList.MouseDoubleClick
+    Private Sub ctlInheritsList_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ctlInheritsList.MouseDoubleClick
         If _navigating Then Return
         _navigating = True
         _timer.Start()
@@ -297,9 +294,9 @@ Public Class Window1
     End Sub
     Public Sub SetLabelColor()
         If _previous.Count > 0 Then
-            Label1.Foreground = Brushes.Blue
+            ctlBack.Foreground = Brushes.Blue
         Else
-            Label1.Foreground = Brushes.Gray
+            ctlBack.Foreground = Brushes.Gray
         End If
         If _next.Count > 0 Then
             ctlForward.Foreground = Brushes.Blue
@@ -320,7 +317,7 @@ Public Class Window1
     Public Sub GoUp(ByVal sender As Object, ByVal e As System.Windows.Input.ExecutedRoutedEventArgs)
         e.Handled = True
         ctlInheritsList.SelectedIndex = 0
-        ctlInheritsFrom_MouseDoubleClick(Me, Nothing)
+        ctlInheritsList_MouseDoubleClick(Me, Nothing)
     End Sub
     ''' <summary>
     ''' The current item goes onto _next before _previous is popped. The filter text is set first so
@@ -408,7 +405,7 @@ Public Class Window1
         ctlFilter.NotifyChange()
     End Sub
 
-    Private Sub Label1_PreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles Label1.PreviewMouseDown
+    Private Sub Label1_PreviewMouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles ctlBack.PreviewMouseDown
         If _previous.Count > 0 Then
             Me.GoBack(Me, Nothing)
         End If
