@@ -135,16 +135,16 @@ Public Class PropertyData
 
 		' Passing True also finds non-public accessors. Write-only properties fall back to the
 		' setter for Shared and parameter data.
-		Dim getMethod = entry.GetGetMethod(True)
+		Dim accessor = entry.GetGetMethod(True)
 
-		If getMethod Is Nothing Then getMethod = entry.GetSetMethod(True)
+		If accessor Is Nothing Then accessor = entry.GetSetMethod(True)
 
-		If getMethod IsNot Nothing Then
-			_isShared = getMethod.IsStatic
+		If accessor IsNot Nothing Then
+			_isShared = accessor.IsStatic
 
 			' A setter's parameters include the trailing value parameter, so a write-only property
 			' lists it among its arguments.
-			For Each param In getMethod.GetParameters
+			For Each param In accessor.GetParameters
 				_arguments.Add(New ArgumentData(param))
 			Next
 		End If
@@ -235,16 +235,15 @@ Public Class MethodData
 
             builder.Append(_name)
             builder.Append("(")
-            ' The flag is inverted: a comma is written before every argument except the first.
-            Dim needsComma As Boolean = True
+            Dim isFirst As Boolean = True
 
-            For Each Field In _arguments
-                If Not needsComma Then
+            For Each argument In _arguments
+                If Not isFirst Then
                     builder.Append(", ")
                 End If
-                needsComma = False
+                isFirst = False
 
-                builder.Append(Field.Text)
+                builder.Append(argument.Text)
             Next
 
             builder.Append(")")
@@ -281,8 +280,8 @@ Public Class MethodData
         ' show as Overridable too.
         _isVirtual = info.IsVirtual
 
-        For Each method In info.GetParameters
-            _arguments.Add(New ArgumentData(method))
+        For Each param In info.GetParameters
+            _arguments.Add(New ArgumentData(param))
         Next
     End Sub
 #End Region
@@ -334,15 +333,15 @@ Public Class EventData
 
             builder.Append("(")
 
-            Dim needsComma As Boolean = True
+            Dim isFirst As Boolean = True
 
-            For Each Field In _arguments
-                If Not needsComma Then
+            For Each argument In _arguments
+                If Not isFirst Then
                     builder.Append(", ")
                 End If
-                needsComma = False
+                isFirst = False
 
-                builder.Append(Field.Text)
+                builder.Append(argument.Text)
             Next
 
             builder.Append(")")
@@ -373,8 +372,8 @@ Public Class EventData
 		If raise IsNot Nothing Then
 			_isShared = raise.IsStatic
 
-			For Each method In raise.GetParameters
-				_arguments.Add(New ArgumentData(method))
+			For Each param In raise.GetParameters
+				_arguments.Add(New ArgumentData(param))
 			Next
 		End If
 	End Sub
@@ -438,8 +437,7 @@ Public Class FieldData
         Get
             Dim builder As New StringBuilder()
 
-            If _isEnum Then
-            Else
+            If Not _isEnum Then
                 If _shared Then builder.Append("Shared ")
 
                 If _constant Then
@@ -453,7 +451,7 @@ Public Class FieldData
 
             If _isEnum Then
                 builder.Append(" = ")
-                builder.Append(_value.ToString)
+                builder.Append(_value)
             Else
                 builder.Append(" As ")
                 builder.Append(_typeName)
