@@ -7,7 +7,7 @@ Public Class ArgumentData
 
 #Region "Class Private Variables"
     Private _name As String
-    Private _TypeName As String
+    Private _typeName As String
     Private _passBy As String
     Private _isOptional As Boolean
     Private _defaultValue As String
@@ -25,10 +25,10 @@ Public Class ArgumentData
 
     Public Property TypeName As String
         Get
-            Return _TypeName
+            Return _typeName
         End Get
         Set(ByVal value As String)
-            _TypeName = value
+            _typeName = value
         End Set
     End Property
 
@@ -61,7 +61,7 @@ Public Class ArgumentData
             strText &= If(Me.IsOptional, "Optional ", "")
             ' With the parameterless constructor _passBy stays Nothing, which the & operator joins
             ' as an empty string.
-            strText &= _passBy & _name & " As " & _TypeName
+            strText &= _passBy & _name & " As " & _typeName
             strText &= If(Me.IsOptional, " = " & _defaultValue, "")
             Return strText
         End Get
@@ -75,7 +75,7 @@ Public Class ArgumentData
 
     Sub New(ByVal param As ParameterInfo)
         _name = param.Name
-        _TypeName = param.ParameterType.Name
+        _typeName = param.ParameterType.Name
 
         If param.ParameterType.IsByRef Then
             _passBy = "ByRef "

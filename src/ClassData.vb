@@ -212,9 +212,9 @@ Public Class ClassData
 
             ' Sorting the combined list interleaves properties, methods, events and fields by
             ' name.
-            Dim singleListIn = (From item In allItems Order By item.Name Select item).ToList
+            Dim orderedItems = (From item In allItems Order By item.Name Select item).ToList
 
-            Return singleListIn
+            Return orderedItems
         End Get
     End Property
 #End Region
@@ -248,10 +248,10 @@ Public Class ClassData
 
         ' Properties always use DeclaredOnly, whatever the value of all. Methods, events and
         ' fields widen to FlattenHierarchy when all is set.
-        For Each specialProperty In (From prop In item.GetProperties(BindingFlags.Public Or BindingFlags.Instance Or
+        For Each propertyItem In (From prop In item.GetProperties(BindingFlags.Public Or BindingFlags.Instance Or
                                                                      BindingFlags.DeclaredOnly Or BindingFlags.Static)
                                          Order By prop.Name Select New PropertyData(prop, item.Name)).ToArray
-            _properties.Add(specialProperty)
+            _properties.Add(propertyItem)
         Next
 
         ' Without DeclaredOnly, inherited public instance members appear too. FlattenHierarchy
@@ -272,10 +272,10 @@ Public Class ClassData
         _methods.Clear()
         _methods.AddRange(sortedMethods)
 
-        Dim evenes = item.GetEvents(BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or
+        Dim eventInfos = item.GetEvents(BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or
                                     If(all, BindingFlags.FlattenHierarchy, BindingFlags.DeclaredOnly))
-        For Each evene As EventInfo In evenes
-            _events.Add(New EventData(evene, Name))
+        For Each eventInfo As EventInfo In eventInfos
+            _events.Add(New EventData(eventInfo, Name))
         Next
 
         Dim sortedEvents = (From entry In _events Order By entry.Name Select entry).ToArray
