@@ -3,9 +3,9 @@
 ''' the codes is discarded. Unlike ColDef, color and thickness also get defaults.
 ''' </summary>
 Public Class BorderDef
-    Dim _color As Object = String.Empty
-    Dim _thickness As Object = String.Empty
-    Dim _margin As Object = String.Empty
+    Dim _color As String = String.Empty
+    Dim _thickness As String = String.Empty
+    Dim _margin As String = String.Empty
 
     Private Sub Reset()
         _color = String.Empty

@@ -3,15 +3,15 @@
 ''' fragments can be joined directly.
 ''' </summary>
 Public Class ColDef
-    Dim _align As Object = String.Empty
-    Dim _color As Object = String.Empty
-    Dim _bold As Object = String.Empty
-    Dim _italic As Object = String.Empty
-    Dim _width As Object = String.Empty
-    Dim _name As Object = String.Empty
-    Dim _margin As Object = String.Empty
-    Dim _header As Object = String.Empty
-    Dim _prompt As Object = String.Empty
+    Dim _align As String = String.Empty
+    Dim _color As String = String.Empty
+    Dim _bold As String = String.Empty
+    Dim _italic As String = String.Empty
+    Dim _width As String = String.Empty
+    Dim _name As String = String.Empty
+    Dim _margin As String = String.Empty
+    Dim _header As String = String.Empty
+    Dim _prompt As String = String.Empty
     Dim _includePrompt As Boolean = False
 
     Private Sub Reset()
