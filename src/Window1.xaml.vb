@@ -16,7 +16,7 @@ Public Class Window1
     Public Shared _window As Window1
     Dim _previous As New Stack(Of String)
     Dim _next As New Stack(Of String)
-    Dim _navigating = False
+    Dim _navigating As Boolean = False
     ''' <summary>
     ''' Navigation sets _navigating and starts this 100 ms timer. While the flag is set, filter
     ''' changes made by the navigation itself do not wipe history. Elapsed runs on a thread-pool
